@@ -66,7 +66,7 @@ Partial Public Class Form1
         ' This must come after HeaderFormat is set to green above, because it copies that colour
         ' into the row-number header.
         AA.Details.HeaderFormat.ForeColor = objReport.HeaderFormat.ForeColor
-        AA.Details.UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.ByFieldName
+        AA.Details.UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         ' Family and size come from the current row-number font and only the style changes to
         ' bold, with the size taken in the report's PrintUnit.
         AA.Details.DetailFormat.Font = New System.Drawing.Font(objReport.AutoAA.Details.DetailFormat.Font.FontFamily, objReport.AutoAA.Details.DetailFormat.Font.Size, FontStyle.Bold, objReport.PrintUnit)
@@ -103,9 +103,9 @@ Partial Public Class Form1
             .DetailFormat = New FormatPrint(objReport.DetailFormat)
             ' Size 12 is measured in objReport.PrintUnit, not necessarily in points.
             .DetailFormat.Font = New Font("Arial", 12, FontStyle.Regular, objReport.PrintUnit)
-            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.Manual
+            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByPoints
             .Width = 110
-            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.ByFieldName
+            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
         Col = Nothing
@@ -116,9 +116,9 @@ Partial Public Class Form1
             .HeaderText = "Διεύθυνση"
             .HeaderFormat = New FormatPrint(objReport.HeaderFormat)
             .DetailFormat = New FormatPrint(objReport.DetailFormat)
-            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.Manual
+            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByPoints
             .Width = 100
-            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.CharacterSimbol
+            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.Character
             .DelimiterCharacter.Character = "*"
         End With
         objReport.Columns.Add(Col)
@@ -135,7 +135,7 @@ Partial Public Class Form1
             ' This column's width comes from a count of 8 characters instead of a fixed Width.
             .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByCharacters
             .NbrOfCharacters = 8
-            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.ByFieldName
+            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
         Col = Nothing
@@ -145,10 +145,10 @@ Partial Public Class Form1
             .ColumnName = "Debt"
             .HeaderText = "Χρέος"
             .HeaderFormat = New FormatPrint(objReport.HeaderFormat.Font, Color.Red, AlignmentEnum.Right)
-            .DetailFormat = New FormatPrint(objReport.DetailFormat.Font, objReport.DetailFormat.ForeColor, AlignmentEnum.Right, FormatPrint.ContentFormatTypeEnum.ShortString, "#,###")
-            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.Manual
+            .DetailFormat = New FormatPrint(objReport.DetailFormat.Font, objReport.DetailFormat.ForeColor, AlignmentEnum.Right, FormatPrint.ContentFormatTypeEnum.IsNumberFormat, "#,###")
+            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByPoints
             .Width = 40
-            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.ByFieldName
+            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
         Col = Nothing
@@ -161,11 +161,11 @@ Partial Public Class Form1
             .HeaderFormat.Alignment = AlignmentEnum.Center
             .DetailFormat = New FormatPrint(objReport.DetailFormat)
             .DetailFormat.Alignment = AlignmentEnum.Center
-            .DetailFormat.ContentFormatType = FormatPrint.ContentFormatTypeEnum.Boolean
+            .DetailFormat.ContentFormatType = FormatPrint.ContentFormatTypeEnum.IsBooleanFormat
             .DetailFormat.BooleanTranslateFormat = FormatPrint.BooleanTranslateEnum.TrueFalse
-            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.Manual
+            .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByPoints
             .Width = 60
-            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.ByFieldName
+            .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
             .DelimiterVerticalLine.Width = CType(1.5, Single)
             .DelimiterVerticalLine.Color = Color.Green
         End With

@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Printing
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Prints a DataView as a paginated table through PrintDoc. Set Columns and the other properties,
