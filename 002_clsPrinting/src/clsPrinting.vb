@@ -711,6 +711,10 @@ Imports System.Drawing.Printing
 
     Private Sub PrintDoc_EndPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
 
+        'Takes out the A/A column that BeginPrint added, so the next print starts from the caller's columns
+
+        If AutoAA.Enabled Then Columns.Remove(AutoAA.Details)
+
     End Sub
 
 #End Region
