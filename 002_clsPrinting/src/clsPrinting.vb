@@ -1329,7 +1329,7 @@ Imports System.Drawing.Printing
 
                     ColPrevious.Width = MaxX - ColPrevious.StartX
 
-                    LastColNbrToPrint = intColNbr
+                    LastColNbrToPrint = Math.Max(intColNbr - 1, 0)
 
                     For i = intColNbr To intColsCount - 1
                         Columns.Item(i).IsOverRightMargin = True
