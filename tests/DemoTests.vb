@@ -1,0 +1,70 @@
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports clsPrinting_Test
+
+''' <summary>The demo program with its customers file, under the display that .ci/run gives.</summary>
+Public Class DemoTests
+
+    Private Shared Function OpenDemo() As Form1
+        ' The demo reads ETAIREIA_XYZ.MDB from the current folder; the build puts it beside the tests.
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim demo As New Form1
+        demo.Show()
+        Return demo
+    End Function
+
+    ''' <summary>
+    ''' Clicks the report button and prints from the preview once it is open, where the report
+    ''' must hold the five columns that the demo set.
+    ''' </summary>
+    Private Shared Function PrintFromPreview(ByVal demo As Form1) As String
+        Dim text As String = Nothing
+        Dim columnsAfterPrint = 0
+        Dim report = DirectCast(GetType(Form1).GetField("objReport", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), clsPrinting.clsPrinting)
+        HandleModals(Of PrintPreviewDialog)(
+            Sub() DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick(),
+            Sub(preview)
+                ' The preview draws its pages first, then the print button does what it does on .NET:
+                ' Mono's button does nothing, and Mono's preview keeps its own controller on the document.
+                preview.PrintPreviewControl.Refresh()
+                preview.Document.PrintController = New StandardPrintController()
+                text = PrintedText(AddressOf preview.Document.Print)
+                columnsAfterPrint = report.Columns.Count
+            End Sub)
+        Assert.Equal(5, columnsAfterPrint)
+        Return text
+    End Function
+
+    <Fact>
+    Public Sub DemoStart_OpensItsWindowWithTheCustomers()
+        Using demo = OpenDemo()
+            Assert.Equal("clsPrinting 1.3 Test", demo.Text)
+            Dim customers = DirectCast(GetType(Form1).GetField("PelatesView", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), DataView)
+            Assert.Equal(64, customers.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DemoReport_PrintsTheCustomersFromItsPreview_TheSameOnASecondClick()
+        Using demo = OpenDemo()
+            Dim report = PrintFromPreview(demo)
+            Assert.Equal(report, PrintFromPreview(demo))
+
+            Dim pages = Printing.Pages(report)
+            Assert.Equal(2, pages.Length)
+            Assert.Contains("ΠΕΛΑΤΕΣ ΕΞΩΤΕΡΙΚΟΥ", pages(0))
+            For i As Integer = 0 To 1
+                Dim header = pages(i).Split(ControlChars.Lf).First(Function(line) line.Contains("Εταιρεία"))
+                Assert.Matches("^\s*Α/Α Εταιρεία\s+Διεύθυνση\s+\* Χώρα\s+Χρέος Κρίσιμος;\s*$", header)
+                Assert.Contains("Σελίδα : " & (i + 1) & " / 2", pages(i))
+                Assert.Contains("Ημερ/νία εκτύπωσης : " & Today.ToShortDateString(), pages(i))
+            Next
+            Dim numbers = Regex.Matches(report, "^\s*(\d+) ", RegexOptions.Multiline).Cast(Of Match)().Select(Function(m) CInt(m.Groups(1).Value))
+            Assert.Equal(Enumerable.Range(1, 64), numbers)
+            Assert.Matches("(?m)^\s*1 Foods A Ltd\s+Via Roma 14\s+\*\s+Ιταλία\s+7,920\s+False$", report)
+            Assert.Matches("(?m)^\s*7 Marine G Ltd\s+Damrak 92\s+\*\s+Ολλανδία\s+False$", report)
+            Assert.Equal(16, Regex.Matches(report, "\bTrue$", RegexOptions.Multiline).Count)
+        End Using
+    End Sub
+
+End Class

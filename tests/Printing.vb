@@ -1,0 +1,118 @@
+Imports System.IO
+
+' Windows Forms and the library's print unit are shared by the whole process: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests print with: the PDF printer of stubs/pdf-printer.sh, whose files land in ~/PDF,
+''' or a PreviewPrintController, for the pages without paper.
+''' </summary>
+Module Printing
+
+    Private ReadOnly Folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+
+    ''' <summary>A report of the given columns over rows of Name, Amount, Paid and Since.</summary>
+    Function NewReport(ByVal rows As Integer, ByVal ParamArray columns As String()) As clsPrinting.clsPrinting
+        Dim table As New DataTable()
+        table.Columns.Add("Name", GetType(String))
+        table.Columns.Add("Amount", GetType(Decimal))
+        table.Columns.Add("Paid", GetType(Boolean))
+        table.Columns.Add("Since", GetType(Date))
+        For i As Integer = 1 To rows
+            table.Rows.Add("Name " & i, i * 1000.5D, i Mod 2 = 0, New Date(2026, 1, 1).AddDays(i))
+        Next
+        Dim report As New clsPrinting.clsPrinting
+        report.DataSource = New DataView(table)
+        For Each name In columns
+            report.Columns.Add(New ColumnPrintItem With {.ColumnName = name, .HeaderText = name, .Width = 80})
+        Next
+        Return report
+    End Function
+
+    Function PreviewPages(ByVal report As clsPrinting.clsPrinting) As PreviewPageInfo()
+        Dim controller As New PreviewPrintController
+        report.PrintDoc.PrintController = controller
+        report.Print()
+        Return controller.GetPreviewPageInfo()
+    End Function
+
+    ''' <summary>Runs a print and returns the PDF file that it made in ~/PDF.</summary>
+    Private Function PrintedPdf(ByVal print As Action) As String
+        Dim before As New HashSet(Of String)(If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}))
+        print()
+        For i As Integer = 1 To 300
+            Threading.Thread.Sleep(100)
+            Dim made = If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}).Where(Function(f) Not before.Contains(f)).FirstOrDefault()
+            If made IsNot Nothing Then
+                Threading.Thread.Sleep(500)
+                Return made
+            End If
+        Next
+        Throw New TimeoutException("Nothing reached the PDF printer in " & Folder)
+    End Function
+
+    Private Function Run(ByVal program As String, ByVal arguments As String) As String
+        Dim info As New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        Using proc = Process.Start(info)
+            Dim output = proc.StandardOutput.ReadToEnd()
+            proc.WaitForExit()
+            Return output
+        End Using
+    End Function
+
+    ''' <summary>The text of what a print sent to the PDF printer, its pages split at form feeds.</summary>
+    Function PrintedText(ByVal print As Action) As String
+        Dim pdf = PrintedPdf(print)
+        Dim text = Run("pdftotext", "-layout """ & pdf & """ -")
+        File.Delete(pdf)
+        Return text
+    End Function
+
+    Function Pages(ByVal text As String) As String()
+        Return text.TrimEnd(ChrW(12), ControlChars.Lf).Split(ChrW(12))
+    End Function
+
+    ''' <summary>Page 1 of what a print sent to the PDF printer, at 72 dpi: a pixel a point.</summary>
+    Function PrintedImage(ByVal print As Action) As Bitmap
+        Dim pdf = PrintedPdf(print)
+        Run("pdftoppm", "-r 72 -f 1 -l 1 -singlefile -png """ & pdf & """ """ & pdf & """")
+        File.Delete(pdf)
+        Using png As New Bitmap(pdf & ".png")
+            File.Delete(pdf & ".png")
+            Return New Bitmap(png)
+        End Using
+    End Function
+
+    ''' <summary>How many dark stretches a column of pixels crosses, from top to bottom.</summary>
+    Function DarkRuns(ByVal page As Bitmap, ByVal x As Integer) As Integer
+        Dim runs = 0
+        Dim wasDark = False
+        For y As Integer = 0 To page.Height - 1
+            Dim dark = page.GetPixel(x, y).GetBrightness() < 0.8
+            If dark And Not wasDark Then runs += 1
+            wasDark = dark
+        Next
+        Return runs
+    End Function
+
+    ''' <summary>Runs what opens modal windows of type T, handing each one to handle once it is open.</summary>
+    Function HandleModals(Of T As Form)(ByVal open As Action, ByVal handle As Action(Of T)) As Integer
+        Dim handled = 0
+        Using timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick,
+                Sub()
+                    Dim modal = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                    If modal Is Nothing Then Return
+                    timer.Stop()
+                    handled += 1
+                    handle(modal)
+                    modal.Close()
+                    timer.Start()
+                End Sub
+            timer.Start()
+            open()
+        End Using
+        Return handled
+    End Function
+
+End Module
