@@ -9,7 +9,7 @@ Imports System.IO
 ''' </summary>
 Module Printing
 
-    Private ReadOnly Folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+    Private ReadOnly Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
 
     ''' <summary>A report of the given columns over rows of Name, Amount, Paid and Since.</summary>
     Function NewReport(ByVal rows As Integer, ByVal ParamArray columns As String()) As clsPrinting.clsPrinting
