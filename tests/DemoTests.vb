@@ -63,7 +63,27 @@ Public Class DemoTests
             Assert.Equal(Enumerable.Range(1, 64), numbers)
             Assert.Matches("(?m)^\s*1 Foods A Ltd\s+Via Roma 14\s+\*\s+Ιταλία\s+7,920\s+False$", report)
             Assert.Matches("(?m)^\s*7 Marine G Ltd\s+Damrak 92\s+\*\s+Ολλανδία\s+False$", report)
+            Assert.Matches("(?m)^\s*9 Foods I Ltd\s+\*\s+Ιταλία\s+21,271\s+False$", report)
             Assert.Equal(16, Regex.Matches(report, "\bTrue$", RegexOptions.Multiline).Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DemoReport_ShowsReportErrorsInAMessageBox()
+        Using demo = OpenDemo()
+            Dim customers = DirectCast(GetType(Form1).GetField("PelatesView", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), DataView)
+            customers.Table.Columns.Remove("Country")
+            Dim boxes As New List(Of String)
+
+            HandleModals(Of Form)(
+                Sub() DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick(),
+                Sub(modal)
+                    If TypeOf modal Is PrintPreviewDialog Then modal.Refresh() Else boxes.Add(modal.Text)
+                End Sub)
+
+            ' Mono's preview may draw its pages again while the box is open, and so show it twice.
+            Assert.NotEmpty(boxes)
+            Assert.All(boxes, Sub(title) Assert.Equal("Εκτύπωση", title))
         End Using
     End Sub
 

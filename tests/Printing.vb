@@ -95,24 +95,25 @@ Module Printing
         Return runs
     End Function
 
-    ''' <summary>Runs what opens modal windows of type T, handing each one to handle once it is open.</summary>
+    ''' <summary>
+    ''' Runs what opens modal windows of type T, handing each one to handle once it is open, then
+    ''' closing it; the newest first, so a window that opens over another is handled before it.
+    ''' </summary>
     Function HandleModals(Of T As Form)(ByVal open As Action, ByVal handle As Action(Of T)) As Integer
-        Dim handled = 0
+        Dim handled As New HashSet(Of Form)
         Using timer As New Timer With {.Interval = 300}
             AddHandler timer.Tick,
                 Sub()
-                    Dim modal = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                    Dim modal = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f))
                     If modal Is Nothing Then Return
-                    timer.Stop()
-                    handled += 1
+                    handled.Add(modal)
                     handle(modal)
                     modal.Close()
-                    timer.Start()
                 End Sub
             timer.Start()
             open()
         End Using
-        Return handled
+        Return handled.Count
     End Function
 
 End Module
