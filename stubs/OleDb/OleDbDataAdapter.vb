@@ -26,11 +26,10 @@ Namespace Global.System.Data.OleDb
             Dim table As DataTable = dataSet.Tables(srcTable)
             If table Is Nothing Then table = dataSet.Tables.Add(srcTable)
 
-            ' Column lines of mdb-schema read:  [Name]  Type (size), 
+            ' Column lines of mdb-schema read:  [Name]  Type (size),
             For Each m As Match In Regex.Matches(RunMdbTool("mdb-schema", "-T", _TableName, _DataSource), "^\s*\[([^\]]+)\]\s+(\w+)", RegexOptions.Multiline)
                 If Not table.Columns.Contains(m.Groups(1).Value) Then table.Columns.Add(m.Groups(1).Value, ColumnType(m.Groups(2).Value))
             Next
-            If table.Columns.Count = 0 Then Throw New InvalidOperationException("The table '" & _TableName & "' has no columns.")
 
             Dim count As Integer = 0
             Using parser As New TextFieldParser(New StringReader(RunMdbTool("mdb-export", "-B", _DataSource, _TableName)))
