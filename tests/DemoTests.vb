@@ -13,6 +13,15 @@ Public Class DemoTests
         Return demo
     End Function
 
+    ''' <summary>A private field of the demo's window: its customers or its report.</summary>
+    Private Shared Function Field(Of T)(ByVal demo As Form1, ByVal name As String) As T
+        Return DirectCast(GetType(Form1).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), T)
+    End Function
+
+    Private Shared Sub ClickReportButton(ByVal demo As Form1)
+        DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick()
+    End Sub
+
     ''' <summary>
     ''' Clicks the report button and prints from the preview once it is open, where the report
     ''' must hold the five columns that the demo set.
@@ -20,9 +29,9 @@ Public Class DemoTests
     Private Shared Function PrintFromPreview(ByVal demo As Form1) As String
         Dim text As String = Nothing
         Dim columnsAfterPrint = 0
-        Dim report = DirectCast(GetType(Form1).GetField("objReport", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), clsPrinting.clsPrinting)
+        Dim report = Field(Of clsPrinting.clsPrinting)(demo, "objReport")
         HandleModals(Of PrintPreviewDialog)(
-            Sub() DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick(),
+            Sub() ClickReportButton(demo),
             Sub(preview)
                 ' The preview draws its pages first, then the print button does what it does on .NET:
                 ' Mono's button does nothing, and Mono's preview keeps its own controller on the document.
@@ -39,7 +48,7 @@ Public Class DemoTests
     Public Sub DemoStart_OpensItsWindowWithTheCustomers()
         Using demo = OpenDemo()
             Assert.Equal("clsPrinting 1.3 Test", demo.Text)
-            Dim customers = DirectCast(GetType(Form1).GetField("PelatesView", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), DataView)
+            Dim customers = Field(Of DataView)(demo, "PelatesView")
             Assert.Equal(64, customers.Count)
         End Using
     End Sub
@@ -71,12 +80,12 @@ Public Class DemoTests
     <Fact>
     Public Sub DemoReport_ShowsReportErrorsInAMessageBox()
         Using demo = OpenDemo()
-            Dim customers = DirectCast(GetType(Form1).GetField("PelatesView", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(demo), DataView)
+            Dim customers = Field(Of DataView)(demo, "PelatesView")
             customers.Table.Columns.Remove("Country")
             Dim boxes As New List(Of String)
 
             HandleModals(Of Form)(
-                Sub() DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick(),
+                Sub() ClickReportButton(demo),
                 Sub(modal)
                     If TypeOf modal Is PrintPreviewDialog Then modal.Refresh() Else boxes.Add(modal.Text)
                 End Sub)
