@@ -38,11 +38,12 @@ Module Printing
 
     ''' <summary>Runs a print and returns the PDF file that it made in ~/PDF.</summary>
     Private Function PrintedPdf(ByVal print As Action) As String
-        Dim before As New HashSet(Of String)(If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}))
+        Dim pdfs = Function() If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {})
+        Dim before As New HashSet(Of String)(pdfs())
         print()
         For i As Integer = 1 To 300
             Threading.Thread.Sleep(100)
-            Dim made = If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}).Where(Function(f) Not before.Contains(f)).FirstOrDefault()
+            Dim made = pdfs().Where(Function(f) Not before.Contains(f)).FirstOrDefault()
             If made IsNot Nothing Then
                 Threading.Thread.Sleep(500)
                 Return made
@@ -83,12 +84,17 @@ Module Printing
         End Using
     End Function
 
+    ''' <summary>Whether a pixel is drawn on: a line or text, also where anti-aliasing greys it.</summary>
+    Function IsDark(ByVal page As Bitmap, ByVal x As Integer, ByVal y As Integer) As Boolean
+        Return page.GetPixel(x, y).GetBrightness() < 0.8
+    End Function
+
     ''' <summary>How many dark stretches a column of pixels crosses, from top to bottom.</summary>
     Function DarkRuns(ByVal page As Bitmap, ByVal x As Integer) As Integer
         Dim runs = 0
         Dim wasDark = False
         For y As Integer = 0 To page.Height - 1
-            Dim dark = page.GetPixel(x, y).GetBrightness() < 0.8
+            Dim dark = IsDark(page, x, y)
             If dark And Not wasDark Then runs += 1
             wasDark = dark
         Next

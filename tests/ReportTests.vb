@@ -153,8 +153,8 @@ Public Class ReportTests
         ' Title, header, three detail lines and the footer line, all across the page.
         Dim page = PrintedImage(AddressOf report.Print)
         Assert.Equal(6, DarkRuns(page, bounds.Right - 5))
-        Assert.True(page.GetPixel(bounds.Left, bounds.Bottom - 40).GetBrightness() < 0.8)
-        Assert.True(page.GetPixel(bounds.Right, bounds.Bottom - 40).GetBrightness() < 0.8)
+        Assert.True(IsDark(page, bounds.Left, bounds.Bottom - 40))
+        Assert.True(IsDark(page, bounds.Right, bounds.Bottom - 40))
 
         report.PrintDetailLines = False
         report.PrintFooterLine = False
@@ -164,7 +164,7 @@ Public Class ReportTests
         Dim fieldX = CInt(report.Columns("Name").StartX + 70)
         Assert.Equal(0, DarkRuns(page, bounds.Right - 5))
         Assert.Equal(2, DarkRuns(page, fieldX))
-        Assert.True(page.GetPixel(bounds.Left, bounds.Bottom - 40).GetBrightness() > 0.8)
+        Assert.False(IsDark(page, bounds.Left, bounds.Bottom - 40))
     End Sub
 
     <Fact>
