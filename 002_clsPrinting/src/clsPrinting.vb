@@ -567,7 +567,10 @@ Imports System.Drawing.Printing
             previewDialog.WindowState = FormWindowState.Maximized
 
             'Emfanizei to Modal Dialog tou Preview se maximized mode
+            ' The preview may leave its own print controller on the document: it gets its own back.
+            Dim ownController As PrintController = PrintDoc.PrintController
             previewDialog.ShowDialog()
+            PrintDoc.PrintController = ownController
 
             ' The dialog is disposed only after the modal window closes.
             previewDialog.Dispose()
