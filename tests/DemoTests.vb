@@ -22,26 +22,19 @@ Public Class DemoTests
         DirectCast(demo.Controls("btnCreateReport"), Button).PerformClick()
     End Sub
 
-    ''' <summary>
-    ''' Clicks the report button and prints from the preview once it is open, where the report
-    ''' must hold the five columns that the demo set.
-    ''' </summary>
-    Private Shared Function PrintFromPreview(ByVal demo As Form1) As String
-        Dim text As String = Nothing
-        Dim columnsAfterPrint = 0
-        Dim report = Field(Of clsPrinting.clsPrinting)(demo, "objReport")
-        HandleModals(Of PrintPreviewDialog)(
-            Sub() ClickReportButton(demo),
-            Sub(preview)
-                ' The preview draws its pages first, then the print button does what it does on .NET:
-                ' Mono's button does nothing, and Mono's preview keeps its own controller on the document.
-                preview.PrintPreviewControl.Refresh()
-                preview.Document.PrintController = New StandardPrintController()
-                text = PrintedText(AddressOf preview.Document.Print)
-                columnsAfterPrint = report.Columns.Count
-            End Sub)
-        Assert.Equal(5, columnsAfterPrint)
-        Return text
+    ''' <summary>Whether a preview window shows pages once it has drawn them: white on its grey area.</summary>
+    Private Shared Function ShowsPages(ByVal preview As PrintPreviewDialog) As Boolean
+        Dim control = preview.PrintPreviewControl
+        control.Refresh()
+        Using shot As New Bitmap(control.Width, control.Height)
+            control.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+            For x As Integer = 0 To shot.Width - 1 Step 4
+                For y As Integer = 0 To shot.Height - 1 Step 4
+                    If shot.GetPixel(x, y).ToArgb() = Color.White.ToArgb() Then Return True
+                Next
+            Next
+        End Using
+        Return False
     End Function
 
     <Fact>
@@ -54,10 +47,26 @@ Public Class DemoTests
     End Sub
 
     <Fact>
-    Public Sub DemoReport_PrintsTheCustomersFromItsPreview_TheSameOnASecondClick()
+    Public Sub DemoReport_PreviewsTheCustomersOnEveryClick_AndPrintsThemFromThePreview()
         Using demo = OpenDemo()
-            Dim report = PrintFromPreview(demo)
-            Assert.Equal(report, PrintFromPreview(demo))
+            Dim objReport = Field(Of clsPrinting.clsPrinting)(demo, "objReport")
+            Dim ownController = objReport.PrintDoc.PrintController
+            Dim shown As New List(Of Boolean)
+            HandleModals(Of PrintPreviewDialog)(Sub() ClickReportButton(demo), Sub(preview) shown.Add(ShowsPages(preview)))
+
+            Dim report As String = Nothing
+            Dim columnsAtPrint = 0
+            HandleModals(Of PrintPreviewDialog)(
+                Sub() ClickReportButton(demo),
+                Sub(preview)
+                    shown.Add(ShowsPages(preview))
+                    ' What .NET's print button does, which Mono's leaves undone: print with the document's own controller.
+                    preview.Document.PrintController = ownController
+                    report = PrintedText(AddressOf preview.Document.Print)
+                    columnsAtPrint = objReport.Columns.Count
+                End Sub)
+            Assert.Equal({True, True}, shown)
+            Assert.Equal(5, columnsAtPrint)
 
             Dim pages = Printing.Pages(report)
             Assert.Equal(2, pages.Length)

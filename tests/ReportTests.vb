@@ -58,6 +58,13 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub PrintAfterAPreview_ReachesThePrinter()
+        Dim report = NewReport(3, "Name")
+        Assert.Equal(1, HandleModals(Of PrintPreviewDialog)(AddressOf report.PrintPreview, Sub(preview) preview.PrintPreviewControl.Refresh()))
+        Assert.Contains("3 Name 3", PrintedText(AddressOf report.Print))
+    End Sub
+
+    <Fact>
     Public Sub PageOrientation_PrintsWithThatOrientationsMargins()
         Dim report = NewReport(1, "Name")
         Dim margins = report.PageMarginsCurrent
