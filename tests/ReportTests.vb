@@ -134,12 +134,20 @@ Public Class ReportTests
         Assert.Equal(0, DarkRuns(page, right + 10))
         Assert.True(DarkRuns(page, right - 10) > 3)
 
+        ' Printed again with the columns narrowed, the skipped one prints, clipped as the last column.
         amount.Width = 50
-        since.IsOverRightMargin = False
         since.Width = 300
         report.DisplayMessageWhenFieldIsOverMargin = False
         PreviewPages(report)
         Assert.Equal(right - since.StartX, since.Width)
+        Assert.Equal({False, False, False}, {name.IsOverRightMargin, amount.IsOverRightMargin, since.IsOverRightMargin})
+
+        ' A first column wider than the page is clipped and printed; only the next ones are skipped.
+        report.AutoAA.Details.Width = 1000
+        report.PrintDoc.PrintController = New StandardPrintController
+        Dim text = PrintedText(AddressOf report.Print)
+        Assert.Contains("Α/Α", text)
+        Assert.DoesNotContain("Name", text)
     End Sub
 
     <Fact>

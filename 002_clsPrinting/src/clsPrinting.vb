@@ -1288,6 +1288,7 @@ Imports System.Drawing.Printing
             For intColNbr = 0 To intColsCount - 1
 
                 ColCurrent = Columns.Item(intColNbr)
+                ColCurrent.IsOverRightMargin = False 'A column skipped on an earlier run prints again if it now fits
 
                 If intColNbr = 0 Then
 
@@ -1334,7 +1335,7 @@ Imports System.Drawing.Printing
 
                     LastColNbrToPrint = Math.Max(intColNbr - 1, 0)
 
-                    For i = intColNbr To intColsCount - 1
+                    For i = LastColNbrToPrint + 1 To intColsCount - 1
                         Columns.Item(i).IsOverRightMargin = True
                     Next
 
