@@ -30,9 +30,11 @@ Module Printing
     End Function
 
     Function PreviewPages(ByVal report As clsPrinting.clsPrinting) As PreviewPageInfo()
+        Dim ownController = report.PrintDoc.PrintController
         Dim controller As New PreviewPrintController
         report.PrintDoc.PrintController = controller
         report.Print()
+        report.PrintDoc.PrintController = ownController
         Return controller.GetPreviewPageInfo()
     End Function
 

@@ -144,7 +144,6 @@ Public Class ReportTests
 
         ' A first column wider than the page is clipped and printed; only the next ones are skipped.
         report.AutoAA.Details.Width = 1000
-        report.PrintDoc.PrintController = New StandardPrintController
         Dim text = PrintedText(AddressOf report.Print)
         Assert.Contains("Α/Α", text)
         Assert.DoesNotContain("Name", text)
