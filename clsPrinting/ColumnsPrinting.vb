@@ -54,7 +54,7 @@ Public Class ColumnsPrinting
     Public Function Find(ByVal NameCol As String) As Integer
         Dim i As Integer = 0
         Dim IsFind As Boolean = False
-        Dim tempColumnPrintItem As ColumnPrintItem = New ColumnPrintItem
+        Dim tempColumnPrintItem As ColumnPrintItem
         Try
             While i <= (Count - 1) And IsFind = False
                 tempColumnPrintItem = item(i)
@@ -67,7 +67,6 @@ Public Class ColumnsPrinting
         Catch
             i = -1
         End Try
-        tempColumnPrintItem = Nothing
         If IsFind = True Then Return (i) Else Return (-1)
     End Function
     ''' <summary>

@@ -111,13 +111,11 @@ Imports System.Drawing.Printing
     System.ComponentModel.Browsable(False)> Public Property DataSource() As DataView
 
         Get
-            If _objDataView Is Nothing Then Return Nothing
             Return _objDataView
         End Get
 
         Set(ByVal Value As DataView)
             Try
-                _objDataView = New DataView
                 _objDataView = Value
             Catch ex As Exception
                 _ErrorMsg = "Δεν μπορώ να καθορίσω την πηγή δεδομένων" & ControlChars.CrLf & ex.Message
@@ -192,12 +190,10 @@ Imports System.Drawing.Printing
                 If (Value.Portrait Is Nothing And Value.Landscape Is Nothing) Then Exit Property
                 'Exei oristei to Portrait
                 If (Not Value.Portrait Is Nothing) Then
-                    _PageMargins.Portrait = New Margins
                     _PageMargins.Portrait = Value.Portrait
                 End If
                 'Exei oristei to Landscape
                 If (Not Value.Landscape Is Nothing) Then
-                    _PageMargins.Landscape = New Margins
                     _PageMargins.Landscape = Value.Landscape
                 End If
             Catch ex As Exception
@@ -219,12 +215,10 @@ Imports System.Drawing.Printing
                 If (Value.Portrait Is Nothing And Value.Landscape Is Nothing) Then Exit Property
                 'Exei oristei to Portrait
                 If (Not Value.Portrait Is Nothing) Then
-                    _PageMarginsDefault.Portrait = New Margins
                     _PageMarginsDefault.Portrait = Value.Portrait
                 End If
                 'Exei oristei to Landscape
                 If (Not Value.Landscape Is Nothing) Then
-                    _PageMarginsDefault.Landscape = New Margins
                     _PageMarginsDefault.Landscape = Value.Landscape
                 End If
             Catch ex As Exception
@@ -627,19 +621,15 @@ Imports System.Drawing.Printing
 
             'Set the orientation and the margins of the DefaultPageSettings according to the user selection
 
-            Dim printDocValue As Printing.PageSettings = PrintDoc.DefaultPageSettings
+            Dim pageSettings As Printing.PageSettings = PrintDoc.DefaultPageSettings
 
             If PageOrientation = PageOrientationEnum.Portrait Then
-                printDocValue.Landscape = False
-                printDocValue.Margins = New Printing.Margins 'Margins are defined in 1/100 of an inch
-                printDocValue.Margins = _PageMargins.Portrait
+                pageSettings.Landscape = False
+                pageSettings.Margins = _PageMargins.Portrait 'Margins are defined in 1/100 of an inch
             Else
-                printDocValue.Landscape = True
-                printDocValue.Margins = New Printing.Margins 'Margins are defined in 1/100 of an inch
-                printDocValue.Margins = _PageMargins.Landscape
+                pageSettings.Landscape = True
+                pageSettings.Margins = _PageMargins.Landscape 'Margins are defined in 1/100 of an inch
             End If
-
-            printDocValue = Nothing
 
         Catch ex As Exception
             _ErrorMsg = "Πρόβλημα στην αρχικοποίηση της εκτύπωσης" & ControlChars.CrLf & ex.Message
@@ -656,7 +646,7 @@ Imports System.Drawing.Printing
         e.Graphics.PageUnit = PrintUnit 'All drawing on the page is done in the current unit of measurement
 
         Dim y As Double = e.MarginBounds.Top 'The current vertical position, starting from the top margin
-        Dim isM_Printed As Boolean = False 'False when there are no more data rows to be printed
+        Dim isRowPrinted As Boolean = False 'False when there are no more data rows to be printed
 
         ' Column positions are recalculated on every page. Any over-margin message box therefore
         ' appears once per page.
@@ -687,8 +677,8 @@ Imports System.Drawing.Printing
             ' when the rows run out.
             While Not IsInFooter(y, e)
                 _yDelim = y
-                isM_Printed = PrintDetailLine(y, e)
-                If (Not isM_Printed) Then
+                isRowPrinted = PrintDetailLine(y, e)
+                If (Not isRowPrinted) Then
                     PrintRemainingVerticalLines(y, e)
                     Exit While
                 End If
@@ -701,7 +691,7 @@ Imports System.Drawing.Printing
 
             'If there are more records then print next page
 
-            If isM_Printed Then
+            If isRowPrinted Then
                 e.HasMorePages = True
                 _PrintPageNumber.PageNumber = _PrintPageNumber.PageNumber + 1
             Else
@@ -749,7 +739,7 @@ Imports System.Drawing.Printing
 
     Private Function PrintHeader(ByRef y As Double, ByVal e As PrintPageEventArgs) As Boolean
 
-        Dim colItem As New ColumnPrintItem
+        Dim colItem As ColumnPrintItem
         Dim i As Integer
 
         Try
@@ -797,7 +787,7 @@ Imports System.Drawing.Printing
 
     Private Function PrintDetailLine(ByRef y As Double, ByVal e As PrintPageEventArgs) As Boolean
 
-        Dim colItem As New ColumnPrintItem
+        Dim colItem As ColumnPrintItem
         Dim Value As Object 'H timh tou pediou sthn trexousa grammh
         Dim i As Integer
         Dim columnsCount As Integer
@@ -1028,9 +1018,6 @@ Imports System.Drawing.Printing
 
             Finally
 
-                'Reset the Rectangle and the brush variables
-
-                rectF = New RectangleF
                 textBrush.Dispose()
 
             End Try
@@ -1127,12 +1114,7 @@ Imports System.Drawing.Printing
 
                     delimBrush.Dispose()
 
-                    delimFormatPrint = Nothing
-
                 End If
-
-                'Reset the Rectangle object variable
-                rectF = New RectangleF
 
             End With
 
@@ -1214,9 +1196,7 @@ Imports System.Drawing.Printing
 
         Try
 
-            Dim ColItem As New ColumnPrintItem
-
-            ColItem = Columns.Item(Columns.Count - 1)
+            Dim ColItem As ColumnPrintItem = Columns.Item(Columns.Count - 1)
 
             While Not IsInFooter(y, e)
 
@@ -1241,8 +1221,6 @@ Imports System.Drawing.Printing
                 y = y + _DetailHeight
 
             End While
-
-            ColItem = Nothing
 
             Return True
 
@@ -1277,9 +1255,6 @@ Imports System.Drawing.Printing
             'The right limit of the printing is the right margin
 
             MaxX = e.MarginBounds.Right
-
-            ColCurrent = New ColumnPrintItem
-            ColPrevious = New ColumnPrintItem
 
             intColsCount = Columns.Count
 
@@ -1316,8 +1291,6 @@ Imports System.Drawing.Printing
                         Case ColumnPrintItem.MeasureColumnWidthEnum.BySampleText
                             ColPrevious.Width = GetColumnWidthFromSampleText(ColPrevious, e)
                     End Select
-
-                    If ColPrevious.MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByCharacters Then ColPrevious.Width = GetColumnWidthFromNbrOfCharacters(ColPrevious, e)
 
                     ' Each column starts after the previous column's width plus one SpaceWidth
                     ' gap. Example: StartX 30, width 25 and space 5 give 60.
