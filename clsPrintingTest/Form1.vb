@@ -57,7 +57,7 @@ Partial Public Class Form1
 
         Dim objHeader As New FormatPrint(objReport.HeaderFormat)
         objHeader.ForeColor = Color.Green
-        objReport.HeaderFormat = New FormatPrint(objHeader)
+        objReport.HeaderFormat = objHeader
 
         Dim AA As New AutoAAStruct
         AA.Enabled = True
@@ -108,7 +108,6 @@ Partial Public Class Form1
             .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
-        Col = Nothing
 
         Col = New ColumnPrintItem
         With Col
@@ -122,7 +121,6 @@ Partial Public Class Form1
             .DelimiterCharacter.Character = "*"
         End With
         objReport.Columns.Add(Col)
-        Col = Nothing
 
         Col = New ColumnPrintItem
         With Col
@@ -138,7 +136,6 @@ Partial Public Class Form1
             .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
-        Col = Nothing
 
         Col = New ColumnPrintItem
         With Col
@@ -151,7 +148,6 @@ Partial Public Class Form1
             .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
         End With
         objReport.Columns.Add(Col)
-        Col = Nothing
 
         Col = New ColumnPrintItem
         With Col
@@ -166,11 +162,10 @@ Partial Public Class Form1
             .MeasureColumnWidth = ColumnPrintItem.MeasureColumnWidthEnum.ByPoints
             .Width = 60
             .UseDelimiter = ColumnPrintItem.DelimeterTypeEnum.VerticalLine
-            .DelimiterVerticalLine.Width = CType(1.5, Single)
+            .DelimiterVerticalLine.Width = 1.5
             .DelimiterVerticalLine.Color = Color.Green
         End With
         objReport.Columns.Add(Col)
-        Col = Nothing
 
         objReport.PrintDoc.DocumentName = "Προεπισκόπηση πελατών εξωτερικού"
         objReport.PrintPreview()
